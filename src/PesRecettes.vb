@@ -302,7 +302,6 @@ Public Class PesRecettes
                     Titre = LectRecette("0008", Nofic)
                     If Strings.Left(Titre, 4) = "0008" Then
                         Tas = Split(Titre, "|")
-                        Recette.PES_RecetteAller.Bordereau(Bordereau).Piece(Piece).LigneDePiece(PjAnnexe).BlocLignePiece.Item = "InfoPrelevement"
                         Recette.PES_RecetteAller.Bordereau(Bordereau).Piece(Piece).LigneDePiece(PjAnnexe).BlocLignePiece.Item =
                             ToInfoPrelevement(Tas(2), Tas(3), Tas(4), Tas(5))
                         Titre = LectRecette("0011", Nofic)

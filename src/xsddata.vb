@@ -77,6 +77,130 @@ Public Class Base_Texte64
     <XmlAttribute> Public V As String
 End Class
 
+Public Class Base_Alphanum13
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Alphanum2
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Alphanum4
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Booleen
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Date
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Montant
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_MontantPositifStrict
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Montant_Light
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Num10
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Num12
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Num13
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Num14
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Num20
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Num3
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Num5
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Num6
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Num60TalonOptique
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Num7
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Taux
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Taux_Light
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Texte10
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Texte160
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Texte24
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Texte25
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Texte30
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Texte32
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Texte34IBAN
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Texte38
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Texte5
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Texte50
+    <XmlAttribute> Public V As String
+End Class
+
+Public Class Base_Texte7
+    <XmlAttribute> Public V As String
+End Class
+
 Public Class TDomaine
     ''' <summary>
     ''' V is an enum, a value type, so the attribute is always written. If V is never set, the
@@ -86,6 +210,234 @@ Public Class TDomaine
     <XmlAttribute> Public V As TDomaineV
 
 End Class
+
+Public Class TAdresseTypAdr
+    <XmlAttribute> Public V As TAdresseTypAdrV
+End Class
+
+Public Enum TAdresseTypAdrV
+    <XmlEnum("1")> Item1 = 1
+    <XmlEnum("2")> Item2 = 2
+    <XmlEnum("3")> Item3 = 3
+End Enum
+
+Public Class TCatTiers
+    <XmlAttribute> Public V As TCatTiersV
+End Class
+
+Public Enum TCatTiersV
+    <XmlEnum("01")> Item01
+    <XmlEnum("20")> Item20
+    <XmlEnum("21")> Item21
+    <XmlEnum("22")> Item22
+    <XmlEnum("23")> Item23
+    <XmlEnum("24")> Item24
+    <XmlEnum("25")> Item25
+    <XmlEnum("26")> Item26
+    <XmlEnum("27")> Item27
+    <XmlEnum("28")> Item28
+    <XmlEnum("29")> Item29
+    <XmlEnum("50")> Item50
+    <XmlEnum("60")> Item60
+    <XmlEnum("61")> Item61
+    <XmlEnum("62")> Item62
+    <XmlEnum("63")> Item63
+    <XmlEnum("64")> Item64
+    <XmlEnum("65")> Item65
+    <XmlEnum("70")> Item70
+    <XmlEnum("71")> Item71
+    <XmlEnum("72")> Item72
+    <XmlEnum("73")> Item73
+    <XmlEnum("74")> Item74
+End Enum
+
+Public Class TNatIdTiers
+    <XmlAttribute> Public V As TNatIdTiersV
+End Class
+
+Public Enum TNatIdTiersV
+    <XmlEnum("01")> Item01
+    <XmlEnum("02")> Item02
+    <XmlEnum("03")> Item03
+    <XmlEnum("04")> Item04
+End Enum
+
+Public Class TNatJur
+    <XmlAttribute> Public V As TNatJurV
+End Class
+
+Public Enum TNatJurV
+    <XmlEnum("01")> Item01
+    <XmlEnum("02")> Item02
+    <XmlEnum("03")> Item03
+    <XmlEnum("04")> Item04
+    <XmlEnum("05")> Item05
+    <XmlEnum("06")> Item06
+    <XmlEnum("07")> Item07
+    <XmlEnum("08")> Item08
+    <XmlEnum("09")> Item09
+    <XmlEnum("10")> Item10
+    <XmlEnum("11")> Item11
+    <XmlEnum("00")> Item00
+End Enum
+
+Public Class TNatPce
+    <XmlAttribute> Public V As TNatPceV
+End Class
+
+Public Enum TNatPceV
+    <XmlEnum("01")> Item01
+    <XmlEnum("02")> Item02
+    <XmlEnum("03")> Item03
+    <XmlEnum("04")> Item04
+    <XmlEnum("05")> Item05
+    <XmlEnum("06")> Item06
+    <XmlEnum("07")> Item07
+    <XmlEnum("08")> Item08
+    <XmlEnum("09")> Item09
+    <XmlEnum("10")> Item10
+    <XmlEnum("11")> Item11
+    <XmlEnum("12")> Item12
+    <XmlEnum("13")> Item13
+    <XmlEnum("14")> Item14
+    <XmlEnum("15")> Item15
+    <XmlEnum("16")> Item16
+    <XmlEnum("17")> Item17
+    <XmlEnum("18")> Item18
+End Enum
+
+Public Class TNatPceOrig
+    <XmlAttribute> Public V As TNatPceOrigV
+End Class
+
+Public Enum TNatPceOrigV
+    <XmlEnum("01")> Item01
+    <XmlEnum("02")> Item02
+    <XmlEnum("03")> Item03
+End Enum
+
+Public Class TNatPrel
+    <XmlAttribute> Public V As TNatPrelV
+End Class
+
+Public Enum TNatPrelV
+    <XmlEnum("01")> Item01
+    <XmlEnum("02")> Item02
+End Enum
+
+Public Class TPJReferenceSupport
+    <XmlAttribute> Public V As TPJReferenceSupportV
+End Class
+
+Public Enum TPJReferenceSupportV
+    <XmlEnum("01")> Item01
+    <XmlEnum("02")> Item02
+    <XmlEnum("03")> Item03
+End Enum
+
+Public Class TPerPrel
+    <XmlAttribute> Public V As TPerPrelV
+End Class
+
+Public Enum TPerPrelV
+    <XmlEnum("01")> Item01
+    <XmlEnum("02")> Item02
+    <XmlEnum("03")> Item03
+    <XmlEnum("04")> Item04
+    <XmlEnum("05")> Item05
+    <XmlEnum("06")> Item06
+End Enum
+
+Public Class TTypAdr
+    <XmlAttribute> Public V As TTypAdrV
+End Class
+
+Public Enum TTypAdrV
+    <XmlEnum("01")> Item01
+End Enum
+
+Public Class TTypBord
+    <XmlAttribute> Public V As TTypBordV
+End Class
+
+Public Enum TTypBordV
+    <XmlEnum("01")> Item01
+    <XmlEnum("02")> Item02
+    <XmlEnum("03")> Item03
+    <XmlEnum("04")> Item04
+    <XmlEnum("05")> Item05
+    <XmlEnum("06")> Item06
+End Enum
+
+Public Class TTypEdition
+    <XmlAttribute> Public V As TTypEditionV
+End Class
+
+Public Enum TTypEditionV
+    <XmlEnum("02")> Item02
+End Enum
+
+Public Class TTypPce
+    <XmlAttribute> Public V As TTypPceV
+End Class
+
+Public Enum TTypPceV
+    <XmlEnum("01")> Item01
+    <XmlEnum("02")> Item02
+    <XmlEnum("03")> Item03
+    <XmlEnum("04")> Item04
+    <XmlEnum("05")> Item05
+    <XmlEnum("06")> Item06
+    <XmlEnum("07")> Item07
+    <XmlEnum("08")> Item08
+    <XmlEnum("09")> Item09
+    <XmlEnum("10")> Item10
+    <XmlEnum("11")> Item11
+    <XmlEnum("12")> Item12
+    <XmlEnum("13")> Item13
+    <XmlEnum("14")> Item14
+    <XmlEnum("15")> Item15
+End Enum
+
+Public Class TTypTiers
+    <XmlAttribute> Public V As TTypTiersV
+End Class
+
+Public Enum TTypTiersV
+    <XmlEnum("01")> Item01
+End Enum
+
+Public Enum TDomaineV
+    <XmlEnum("02")> Item02
+End Enum
+
+Public Enum TTypTiersFactureV
+    <XmlEnum("01")> Item01
+    <XmlEnum("02")> Item02
+    <XmlEnum("03")> Item03
+    <XmlEnum("04")> Item04
+    <XmlEnum("05")> Item05
+    <XmlEnum("06")> Item06
+    <XmlEnum("07")> Item07
+    <XmlEnum("10")> Item10
+    <XmlEnum("11")> Item11
+    <XmlEnum("12")> Item12
+    <XmlEnum("13")> Item13
+    <XmlEnum("14")> Item14
+    <XmlEnum("15")> Item15
+    <XmlEnum("20")> Item20
+    <XmlEnum("21")> Item21
+    <XmlEnum("22")> Item22
+    <XmlEnum("23")> Item23
+    <XmlEnum("24")> Item24
+    <XmlEnum("25")> Item25
+    <XmlEnum("26")> Item26
+    <XmlEnum("30")> Item30
+End Enum
+
+Public Enum TTypeFactureV
+    <XmlEnum("01")> Item01
+End Enum
 
 Public Class TParametres
     ''' <summary>
@@ -604,4 +956,235 @@ End Class
 
     <XmlAttribute(DataType:="ID")> _
     Public Id As String
+End Class
+
+
+'******** CHOIX DES ELEMENTS DE SIGNATURE ********
+
+Public Enum ItemsChoiceType
+    X509IssuerSerial
+    X509SKI
+    X509SubjectName
+    X509Certificate
+    X509CRL
+    <XmlEnum("##any:")> Item
+End Enum
+
+Public Enum ItemsChoiceType1
+    KeyName
+    KeyValue
+    RetrievalMethod
+    X509Data
+    PGPData
+    SPKIData
+    MgmtData
+    <XmlEnum("##any:")> Item
+End Enum
+
+Public Enum ItemChoiceType1
+    PGPKeyID
+    PGPKeyPacket
+    <XmlEnum("##any:")> Item
+End Enum
+
+
+'******** PES_ALLER RECETTES ********
+
+<XmlRoot("PES_Aller", [Namespace]:="", IsNullable:=False)> Public Class PES_Aller
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Enveloppe As TEnveloppe
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public EnTetePES As TEnTetePES
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public PES_RecetteAller As TPES_RecetteAller
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public PES_PJ As TPES_PJs
+End Class
+
+Public Class TCarteVisite
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Sigle As Base_Texte32
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Adresse As Base_Texte38
+End Class
+
+Public Class TEnTetePES
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public DteStr As Base_Date
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdPost As Base_Texte7
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdColl As Base_Num14
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public FinJur As Base_Num20
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public CodCol As Base_Alphanum3
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public CodBud As Base_Alphanum2
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public LibelleColBud As Base_Texte38
+End Class
+
+Public Class TPES_RecetteAller
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public EnTeteRecette As TPES_RecetteAllerEnTeteRecette
+    <XmlElement("Bordereau", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Bordereau() As TBordereau
+End Class
+
+Public Class TPES_RecetteAllerEnTeteRecette
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdVer As Base_Num2
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public InfoDematerialisee As Base_Booleen
+End Class
+
+Public Class TBordereau
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public BlocBordereau As TBlocBordereau
+    <XmlElement("Piece", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Piece() As TPiece
+End Class
+
+Public Class TBlocBordereau
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Exer As Base_Annee
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdBord As Base_Num7
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public DteBordEm As Base_Date
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public TypBord As TTypBord
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NbrPce As Base_Num5
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public MtCumulAnnuel As Base_Montant
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public MtBordHt As Base_Montant
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public MtBordTVA As Base_Montant
+End Class
+
+Public Class TPiece
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public BlocPiece As TBlocPiece
+    <XmlElement("LigneDePiece", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public LigneDePiece() As TLigneDePiece
+End Class
+
+Public Class TBlocPiece
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdPce As Base_Num13
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public TypPce As TTypPce
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NatPce As TNatPce
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Edition As TTypEdition
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NumeroFacture As Base_Texte20
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NumeroMarche As Base_Texte50
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NumeroEngagement As Base_Texte50
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public CodeService As Base_Texte100
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NomService As Base_Texte100
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdRol As Base_Num7
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public ObjPce As Base_Texte160
+    <XmlElement("PJRef", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public PJRef() As TPJReference
+End Class
+
+Public Class TPJReference
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Support As TPJReferenceSupport
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdUnique As Base_Alphanum50
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NomPJ As Base_Texte100
+End Class
+
+Public Class TLigneDePiece
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public BlocLignePiece As TBlocLignePiece
+    <XmlElement("Tiers", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Tiers() As TTiers
+End Class
+
+Public Class TBlocLignePiece
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public InfoLignePiece As TInfoLignePiece
+    <XmlElement("InfoPrelevement", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Item As TInfoPrelevement
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public RattachPiece As TRattachPiece
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public LiensIdent As TLiensIdent
+End Class
+
+Public Class TInfoLignePiece
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdLigne As Base_Num6
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public CodProdLoc As Base_Alphanum4
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Nature As Base_Num12
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Fonction As Base_Num10
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Operation As Base_Num10
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public TxTva As Base_Taux
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Majo As Base_Booleen
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public TvaIntraCom As Base_Booleen
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public MtHT As Base_Montant
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public MtTVA As Base_Montant
+End Class
+
+Public Class TInfoPrelevement
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NatPrel As TNatPrel
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public PerPrel As TPerPrel
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public DtePrel As Base_Date
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public MtPrel As Base_MontantPositifStrict
+End Class
+
+Public Class TRattachPiece
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NatPceOrig As TNatPceOrig
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public ExerRat As Base_Annee
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdPceOrig As Base_Num13
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdLigneOrig As Base_Num6
+End Class
+
+Public Class TLiensIdent
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdMarche As Base_Texte30
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdEmpruntOrdo As Base_Texte24
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdActif As Base_Texte25
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdRegie As Base_Texte10
+End Class
+
+Public Class TTiers
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public InfoTiers As TInfoTiersRecette
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Adresse As TAdresse
+End Class
+
+Public Class TInfoTiersRecette
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdTiers As Base_Texte15
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NatIdTiers As TNatIdTiers
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public RefTiers As Base_Texte30
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public CatTiers As TCatTiers
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NatJur As TNatJur
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public TypTiers As TTypTiers
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Civilite As Base_Texte10
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Nom As Base_Texte38
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public ComplNom As Base_Texte38
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Prenom As Base_Texte38
+End Class
+
+Public Class TAdresse
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public TypAdr As TAdresseTypAdr
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Adr1 As Base_Texte38
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Adr2 As Base_Texte38
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Adr3 As Base_Texte38
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public CP As Base_Texte5
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Ville As Base_Texte38
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public CodRes As Base_Booleen
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public CodPays As Base_Num3
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public DteAdr As Base_Date
+End Class
+
+
+'******** DONNEES FACTURE_PES INDIVIDUELLE ********
+
+Public Class TFacturePESIndiv
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public DateEmission As Base_Date
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public DateReglement As Base_Date
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NumeroFacture As Base_Texte50
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public ModalitesReglement As Base_Texte250
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public ModalitesContestation As Base_Texte420
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public ModeRecouvrement As Base_Booleen
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public ConditionsGen As Base_Texte250
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Debiteur As TTiersFacture
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Objet As Base_Texte160
+    <XmlElement("LigneFacture", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public LigneFacture() As TLigneFacture
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public TotalAPayer As TTotalAPayer
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public RefTitre As TRefTitre
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public TalonOptique2Lignes As TTalonOptique2Lignes
+End Class
+
+Public Class TTiersFacture
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Adresse As TAdresseFacture
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public InfoTiers As TInfoTiersFacture
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public InfoSupplTiers As TInfoSupplTiersFacture
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public CpteBancaire As TBancaireFacture
+End Class
+
+Public Class TInfoSupplTiersFacture
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NumTel2 As Base_Texte20
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public HorairesOuv2 As Base_Texte38
+End Class
+
+Public Class TTotalAPayer
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public MtTotalHT As Base_Montant
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public MtTotalTVA As Base_Montant_Light
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public MtTotalTTC As Base_Montant
+End Class
+
+Public Class TRefTitre
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Exercice As Base_Annee
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NumBordereau As Base_Num7
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NumLigne As Base_Num6
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public NumTitre As Base_Num13
+End Class
+
+Public Class TTalonOptique2Lignes
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Ligne1 As Base_Num60TalonOptique
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Ligne2 As Base_Num60TalonOptique
 End Class
