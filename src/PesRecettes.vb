@@ -70,6 +70,7 @@ Public Class PesRecettes
         ' An empty header, budget header or receipt header stops the conversion silently, with no
         ' file written.
         If Trim(Titre) = "" Then
+            FileClose(Nofic)
             Exit Sub
         End If
         ' Field 0 holds the record code, and fields 1 to 12 are read. A header with fewer than 13
@@ -108,6 +109,7 @@ Public Class PesRecettes
         NomFichier102 = "RECETTES-" & Trim(Tas(2)) + "-" + Trim(Tas(3)) + "-Bord-" + Trim(Tas(4)) + "-Du" + datjourFiche
         Titre = LectRecette("0002", Nofic)
         If Trim(Titre) = "" Then
+            FileClose(Nofic)
             Exit Sub
         End If
         Tas = Split(Titre, "|")
@@ -136,6 +138,7 @@ Public Class PesRecettes
         ''Entete Bordereau
         Titre = LectRecette("0003", Nofic)
         If Trim(Titre) = "" Then
+            FileClose(Nofic)
             Exit Sub
         End If
         Tas = Split(Titre, "|")
@@ -152,6 +155,7 @@ Public Class PesRecettes
         Bordereau = 0
         Titre = LectRecette("0004", Nofic)
         If Trim(Titre) = "" Then
+            FileClose(Nofic)
             Exit Sub
         End If
         ' Batches repeat while the current record starts with 0004. An empty line at end of file,
@@ -507,12 +511,13 @@ SuiteRecette:
             End While
             Bordereau = Bordereau + 1
         End While
+        FileClose(Nofic)
 
         Nofic = FreeFile()
         Bordereau = 0
-        ' Any failure in this block is swallowed, including a missing RECETTEPJ file or an
-        ' unreadable attachment. The document is then saved with whatever attachments were built
-        ' so far.
+        ' A missing RECETTEPJ file, or any other failure in this block, is swallowed and the
+        ' document is saved with the attachments built so far. An attachment that cannot be read
+        ' is reported and left out, and the next lines are still read.
         Try
             FileOpen(Nofic, NoFichCTX + "RECETTEPJ", OpenMode.Input)
             Try
@@ -539,7 +544,11 @@ SuiteRecette:
                     If Tas(6) = "N" Then
                         ' Fields 2 to 7 give the unique id, name, description, archived file name,
                         ' transfer flag and type.
-                        Recette.PES_PJ.PJ(Bordereau) = ToPJ(Tas(0), Tas(2), Tas(3), Tas(4), Tas(5), Tas(6), Tas(7))
+                        Try
+                            Recette.PES_PJ.PJ(Bordereau) = ToPJ(Tas(0), Tas(2), Tas(3), Tas(4), Tas(5), Tas(6), Tas(7))
+                        Catch ex As Exception
+                            MessageBox.Show("Erreur sur la pièce jointe " & Tas(2) & " :" & vbCrLf & ex.Message, "Erreur pièce jointe", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        End Try
                     End If
                     Try
                         Titre = LineInput(Nofic)
@@ -556,6 +565,8 @@ SuiteRecette:
                 End While
             End If
         Catch
+        Finally
+            FileClose(Nofic)
         End Try
 
         ' The unsigned XML is always written to C:\Helios first. When signing is enabled, this
@@ -610,7 +621,9 @@ SuiteRecette:
                     MessageBoxIcon.Error)
                 End If
             Catch ex As System.Security.Cryptography.CryptographicException
-
+                MessageBox.Show("Erreur lors de la signature du document XML :" & vbCrLf & ex.Message, _
+                "Erreur signature", MessageBoxButtons.OK, _
+                MessageBoxIcon.Error)
             End Try
             ' This delete is reached after success, failed signing, failed verification or a
             ' caught CryptographicException. In each of those cases the unsigned copy is removed.
@@ -984,7 +997,7 @@ SuiteRecette:
         Dim DropChemin As String
         ' The extension is the text after the first dot. "report.pdf" gives "pdf", while "a.b.pdf"
         ' gives "b" and keeps the default type. A name without a dot has no element 1 and throws,
-        ' which ends the caller's attachment loop.
+        ' and the caller reports that attachment.
         buff = Split(TNomPJGz, ".")
         If buff(1) = "pdf" Or buff(1) = "PDF" Then
             j.MIMEType = "application/pdf"
@@ -1030,6 +1043,8 @@ SuiteRecette:
         j.Value = reader.ReadBytes(ts.Length)
         Do While Not (ts.Length = j.Value.Length)
             System.Threading.Thread.Sleep(10)
+            ts.Position = 0
+            j.Value = reader.ReadBytes(ts.Length)
         Loop
 
         If TTransfert = "O" Then j.Value = reader.ReadBytes("0")
@@ -1403,28 +1418,31 @@ SuiteRecette:
         Catch
             ligneFacture = ""
         End Try
-        While Not Trim(ligneFacture) = ""
-            If BCL = 0 Then
-                ReDim ToFactureIndiv.LigneFacture(BCL)
-            Else : ReDim Preserve ToFactureIndiv.LigneFacture(BCL)
-            End If
-            tas = Split(ligneFacture, "|")
-            If TNumeroFacture = tas(0) Then
-                ToFactureIndiv.LigneFacture(BCL) = ToLigneFacture(tas(0), tas(1), tas(2), tas(3), tas(4), tas(5), tas(6), tas(7), tas(8), tas(9), tas(10), tas(11), tas(12), tas(13), tas(14), tas(15), tas(16))
-                BCL = BCL + 1
-            End If
-            Try
-                ligneFacture = LineInput(Nofich)
-            Catch
-                ligneFacture = ""
-            End Try
-            Contenu.Text = ligneFacture
-            Me.Refresh()
-            ' Every line of the file costs a one-second pause, whether it matches or not.
-            System.Threading.Thread.Sleep(1000)
-            Application.DoEvents()
-        End While
-        FileClose(Nofich)
+        Try
+            While Not Trim(ligneFacture) = ""
+                If BCL = 0 Then
+                    ReDim ToFactureIndiv.LigneFacture(BCL)
+                Else : ReDim Preserve ToFactureIndiv.LigneFacture(BCL)
+                End If
+                tas = Split(ligneFacture, "|")
+                If TNumeroFacture = tas(0) Then
+                    ToFactureIndiv.LigneFacture(BCL) = ToLigneFacture(tas(0), tas(1), tas(2), tas(3), tas(4), tas(5), tas(6), tas(7), tas(8), tas(9), tas(10), tas(11), tas(12), tas(13), tas(14), tas(15), tas(16))
+                    BCL = BCL + 1
+                End If
+                Try
+                    ligneFacture = LineInput(Nofich)
+                Catch
+                    ligneFacture = ""
+                End Try
+                Contenu.Text = ligneFacture
+                Me.Refresh()
+                ' Every line of the file costs a one-second pause, whether it matches or not.
+                System.Threading.Thread.Sleep(1000)
+                Application.DoEvents()
+            End While
+        Finally
+            FileClose(Nofich)
+        End Try
         ToFactureIndiv.TotalAPayer.MtTotalHT.V = TTOMtTotalHT
         ToFactureIndiv.TotalAPayer.MtTotalTVA.V = TTOMtTotalTVA
         ToFactureIndiv.TotalAPayer.MtTotalTTC.V = TTOMtTotalTTC

@@ -469,11 +469,7 @@ Public Class TLigneFacture
     <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public CodeProduit As Base_Texte24
     <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public CodeNature As Base_Texte24
     <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Libelle As Base_Texte200
-    ''' <summary>
-    ''' Unite has no XmlElement attribute, so its namespace form comes from the serializer
-    ''' defaults rather than the Unqualified setting its neighbours use.
-    ''' </summary>
-    Public Unite As Base_Texte38
+    <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Unite As Base_Texte38
     <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public Quantite As Base_Montant
     <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public MtUnitaire As Base_Montant
     ''' <summary>

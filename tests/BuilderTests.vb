@@ -24,6 +24,32 @@ Public Class BuilderTests
     End Sub
 
     <Fact>
+    Public Sub ArchiveStillBeingWrittenIsReadOnceItStopsGrowing()
+        startRct.ChemDoc = dossier
+        startRct.Exer = "2026"
+        Dim archive As String = dossier & "titre\archives2026\gz\X2note.txt.gz"
+        ' A large archive makes its reading last long enough for the writer to add to it meanwhile.
+        File.WriteAllBytes(archive, New Byte(10000000) {})
+        Dim ecriture As New Threading.Thread(
+            Sub()
+                Using flux As New FileStream(archive, FileMode.Append, FileAccess.Write, FileShare.ReadWrite)
+                    Dim fin As Date = Date.Now.AddMilliseconds(500)
+                    Do While Date.Now < fin
+                        flux.WriteByte(2)
+                        flux.Flush()
+                    Loop
+                End Using
+            End Sub)
+        ecriture.Start()
+        Do While New FileInfo(archive).Length < 10001000
+            Threading.Thread.Sleep(1)
+        Loop
+        Dim lecture As Task(Of TPES_PJsPJ) = Task.Run(Function() recettes.ToPJ("", "X2", "note.txt", "D", "note.txt", "N", ""))
+        Assert.True(lecture.Wait(10000), "ToPJ still waits for the archive once it stopped growing")
+        ecriture.Join()
+    End Sub
+
+    <Fact>
     Public Sub InvoiceKeepsTheLinesOfItsNumberAndBuildsTheDebtor()
         Environment.SetEnvironmentVariable("M14EXP", dossier)
         File.WriteAllLines(dossier & "RECETTEFCINDLG", {"F1|2026-01-01|2026-01-31|P1|N1|Repas|10|4|0|0|40|0|0|40|1|1|",

@@ -1,6 +1,7 @@
 Public Class ExempleConverti
     Public ReadOnly Fichier As String
     Public ReadOnly Pes As XElement
+    Public ReadOnly Ouverts As String
 
     Public Sub New()
         Dim travail As String = NouveauDossier()
@@ -8,6 +9,7 @@ Public Class ExempleConverti
         File.Copy(Racine() & "exemple/RecetteAl", export & "RecetteAl")
         File.Copy(Racine() & "exemple/RECETTEPJ", export & "RECETTEPJ")
         Fichier = Convertit(travail, export, Racine() & "exemple/", travail & "C:/Helios")
+        Ouverts = FichiersOuverts
         Pes = XDocument.Load(Fichier).Root
     End Sub
 End Class
@@ -64,6 +66,21 @@ Public Class ConversionTests
         Assert.Equal("application/pdf", pj(0).<Contenu>.<Fichier>.@MIMEType)
         Dim archive As Byte() = File.ReadAllBytes(Racine() & "exemple/titre/archives2026/gz/PJ0001facture.pdf.gz")
         Assert.Equal(Convert.ToBase64String(archive), pj(0).<Contenu>.<Fichier>.Value)
+        ' Once its file is written, the program no longer holds the export or the attachments list.
+        Assert.DoesNotContain("RecetteAl", converti.Ouverts)
+        Assert.DoesNotContain("RECETTEPJ", converti.Ouverts)
+    End Sub
+
+    <Fact>
+    Public Sub UnreadableAttachmentIsReportedAndTheNextOnesAreKept()
+        Dim travail As String = NouveauDossier()
+        Dim export As String = NouveauDossier()
+        File.Copy(Racine() & "exemple/RecetteAl", export & "RecetteAl")
+        File.WriteAllLines(export & "RECETTEPJ", {"101|12|PJ0009|absente.pdf|Sans archive|absente.pdf|N|",
+                                                  "201|13|PJ0002|releve.txt|Relevé des droits de place|releve.txt|N|006"})
+        Dim pes As XElement = XDocument.Load(Convertit(travail, export, Racine() & "exemple/", travail & "C:/Helios")).Root
+        Assert.Equal({"PJ0002"}, pes.<PES_PJ>.<PJ>.<IdUnique>.Select(Function(e) e.@V))
+        Assert.Equal({"Erreur pièce jointe"}, MessagesFermes.Distinct())
     End Sub
 
     <Fact>

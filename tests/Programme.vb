@@ -4,6 +4,11 @@
 ''' Starts the built program as its users do, and hands back the file that it writes.
 ''' </summary>
 Public Module Programme
+    ''' <summary>The names of the error messages that the last run showed and that Convertit closed.</summary>
+    Public MessagesFermes As New List(Of String)
+    ''' <summary>The files that the last run held open once its XML file was written, as ls lists them.</summary>
+    Public FichiersOuverts As String
+
     Public Function Racine() As String
         Dim dossier As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until Directory.Exists(Path.Combine(dossier, "exemple"))
@@ -36,6 +41,7 @@ Public Module Programme
             info.EnvironmentVariables("HOME") = home
             info.EnvironmentVariables("XDG_CONFIG_HOME") = home & ".config"
         End If
+        MessagesFermes.Clear()
         Dim limite As Date = Date.Now.AddSeconds(120)
         Using programme As Process = Process.Start(info)
             Try
@@ -43,9 +49,15 @@ Public Module Programme
                     For Each fichier As String In Directory.GetFiles(sortie, "*.xml")
                         Try
                             XDocument.Load(fichier)
+                            FichiersOuverts = SortieDeCommande("ls", "-l /proc/" & programme.Id & "/fd")
                             Return fichier
                         Catch ex As Exception
                         End Try
+                    Next
+                    ' An error message waits for its OK: press Enter on it, as a user would.
+                    For Each fenetre As String In SortieDeCommande("xdotool", "search --name Erreur").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                        MessagesFermes.Add(SortieDeCommande("xdotool", "getwindowname " & fenetre).Trim())
+                        SortieDeCommande("xdotool", "key --window " & fenetre & " Return")
                     Next
                     Threading.Thread.Sleep(200)
                 Loop
@@ -54,6 +66,17 @@ Public Module Programme
             End Try
         End Using
         Throw New Xunit.Sdk.XunitException("Recettes.exe wrote no file in " & sortie)
+    End Function
+
+    Private Function SortieDeCommande(ByVal commande As String, ByVal arguments As String) As String
+        Dim info As New ProcessStartInfo(commande, arguments)
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        Using outil As Process = Process.Start(info)
+            Dim texte As String = outil.StandardOutput.ReadToEnd()
+            outil.WaitForExit()
+            Return texte
+        End Using
     End Function
 End Module
 
