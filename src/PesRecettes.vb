@@ -45,7 +45,6 @@ Public Class PesRecettes
         Dim Recette As PES_Aller = New PES_Aller()
         Dim Nofic As Integer
         Dim TexteAHacher As String
-        Dim [Continue] As Boolean = True
         Dim RestAvecTVA As String
         Dim RestPosteComptable As String
         Dim NoFichCTX As String
@@ -160,7 +159,7 @@ Public Class PesRecettes
         End If
         ' Batches repeat while the current record starts with 0004. An empty line at end of file,
         ' or any other record, ends the reading of RecetteAl.
-        While [Continue] = True
+        While True
             ''                  Entete Bordereau
             If Not Strings.Left(Titre, 4) = "0004" Then
                 Exit While
@@ -194,7 +193,7 @@ Public Class PesRecettes
 
             Piece = 0
             Titre = LectRecette("0005", Nofic)
-            While [Continue] = True
+            While True
                 If Not Strings.Left(Titre, 4) = "0005" Then
                     Exit While
                 End If
@@ -205,21 +204,17 @@ Public Class PesRecettes
                 End If
 
                 Recette.PES_RecetteAller.Bordereau(Bordereau).Piece(Piece) = New TPiece()
-                Recette.PES_RecetteAller.Bordereau(Bordereau).Piece(Piece).BlocPiece = New TBlocPiece()
                 NatPce = Tas(3)
                 ' Nature 18 is set by member name. Every other nature uses the code-minus-one
                 ' rule. A nature-18 record must carry at least 15 fields, because fields 10 to 14
                 ' are read without a length check.
                 If Trim(NatPce) = "18" Then
-                    Dim tnature As New TNatPce
-                    tnature.V = TNatPceV.Item18
-
                     ' Fields are not passed in file order. Field 5 goes to the role id and field 4
                     ' to the piece object. Field 9 is the edition code, and fields 10 to 14 are
                     ' the invoice, contract, commitment, service code and service name.
                     Recette.PES_RecetteAller.Bordereau(Bordereau).Piece(Piece).BlocPiece = ToBlocPiece(Tas(1),
                            CType([Enum].Parse(GetType(TTypPceV), Str(CInt(Tas(2)) - 1)), TTypPceV),
-                           CType([Enum].Parse(GetType(TNatPceV), CStr(tnature.V)), TNatPceV),
+                           TNatPceV.Item18,
                             Tas(5),
                                                                                                                         Tas(4),
                                                                                                                         Tas(9),
@@ -233,7 +228,7 @@ Public Class PesRecettes
                     ' An upper bound under 10 means only fields 0 to 9 exist, so the invoice
                     ' references are passed empty. ToBlocPiece reads them only when the edition is
                     ' "02".
-                    If UBound(Split(Titre, "|")) < 10 Then
+                    If UBound(Tas) < 10 Then
 
                         Recette.PES_RecetteAller.Bordereau(Bordereau).Piece(Piece).BlocPiece = ToBlocPiece(Tas(1),
                                                                                                      CType(System.Enum.Parse(GetType(TTypPceV), Str(CInt(Tas(2)) - 1)), TTypPceV),
@@ -287,7 +282,7 @@ Public Class PesRecettes
                 ' PjAnnexe is reused here as the line index within the piece and restarts at 0.
                 ' The line number written to the XML is this index plus one, so the third 0006
                 ' line becomes IdLigne 3.
-                Do While [Continue] = True
+                Do
                     Tas = Split(Titre, "|")
                     If PjAnnexe = 0 Then
                         ReDim Recette.PES_RecetteAller.Bordereau(Bordereau).Piece(Piece).LigneDePiece(0)
@@ -334,7 +329,7 @@ Public Class PesRecettes
                             Natorig2.V = TNatPceOrigV.Item03
                         End If
                         Recette.PES_RecetteAller.Bordereau(Bordereau).Piece(Piece).LigneDePiece(PjAnnexe).BlocLignePiece.RattachPiece =
-                            ToRattachPiece(CType([Enum].Parse(GetType(TNatPceOrigV), CStr(Natorig2.V)), TNatPceOrigV),
+                            ToRattachPiece(Natorig2.V,
                             Tas(2), Tas(3), Tas(4))
                     End If
                     Titre = LectRecette("0012", Nofic)
@@ -470,9 +465,9 @@ Public Class PesRecettes
                     ' the identifier nature only when field 1, the identifier, is non-blank.
                     Recette.PES_RecetteAller.Bordereau(Bordereau).Piece(Piece).LigneDePiece(PjAnnexe).Tiers(0).InfoTiers =
                         ToInfoTiers(Tas(1),
-                                    CType([Enum].Parse(GetType(TNatIdTiersV), CStr(TypNatIdTiers2.V)), TNatIdTiersV),
+                                    TypNatIdTiers2.V,
                                     Tas(3),
-                                    CType([Enum].Parse(GetType(TCatTiersV), CStr(TypCatTiers2.V)), TCatTiersV),
+                                    TypCatTiers2.V,
                                     CType([Enum].Parse(GetType(TNatJurV), Str(CInt(Tas(5)) - 1)), TNatJurV),
                                     Tas(6),
                                     Tas(7),
@@ -1047,7 +1042,7 @@ SuiteRecette:
             j.Value = reader.ReadBytes(ts.Length)
         Loop
 
-        If TTransfert = "O" Then j.Value = reader.ReadBytes("0")
+        If TTransfert = "O" Then j.Value = reader.ReadBytes(0)
         reader.Close()
         ToPJ.Contenu.Fichier = j
         ToPJ.IdUnique = New Base_Alphanum50()
@@ -1183,8 +1178,6 @@ SuiteRecette:
 
         ToFactureIndiv = New TFacturePESIndiv()
         fichDeb = Environment.GetEnvironmentVariable("M14EXP")
-        ToFactureIndiv.DateEmission = New Base_Date()
-        ToFactureIndiv.DateReglement = New Base_Date()
         ToFactureIndiv.NumeroFacture = New Base_Texte50()
         ToFactureIndiv.Debiteur = New TTiersFacture()
         ToFactureIndiv.TotalAPayer = New TTotalAPayer()
