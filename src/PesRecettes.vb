@@ -50,7 +50,7 @@ Public Class PesRecettes
         Dim NoFichCTX As String
         Dim SigneXML As Boolean
 
-        Dim NomFichier102 As String
+        Dim NomFichier As String
         Dim Construc As String
 
         ' M14EXP is used as a plain prefix, so it must end with a path separator. When it is
@@ -105,7 +105,7 @@ Public Class PesRecettes
         Recette.Enveloppe.Emetteur.Sigle.V = "XYZ - Editeur Logiciel"
         Recette.Enveloppe.Emetteur.Adresse.V = Tas(12)
         ''Début Fic Doc
-        NomFichier102 = "RECETTES-" & Trim(Tas(2)) + "-" + Trim(Tas(3)) + "-Bord-" + Trim(Tas(4)) + "-Du" + datjourFiche
+        NomFichier = "RECETTES-" & Trim(Tas(2)) + "-" + Trim(Tas(3)) + "-Bord-" + Trim(Tas(4)) + "-Du" + datjourFiche
         Titre = LectRecette("0002", Nofic)
         If Trim(Titre) = "" Then
             FileClose(Nofic)
@@ -316,20 +316,20 @@ Public Class PesRecettes
                     ' The link to an earlier piece is written only when field 2 is filled. Fields
                     ' 2 to 4 give the exercise, piece id and line id of that piece.
                     If Not Trim(Tas(2)) = "" Then
-                        Dim Natorig2 As New TNatPceOrig
-                        ' Codes 1 to 3 map to Item01 to Item03. Any other value leaves Natorig2 at
+                        Dim NatPceOrig As New TNatPceOrig
+                        ' Codes 1 to 3 map to Item01 to Item03. Any other value leaves NatPceOrig at
                         ' its default.
                         If CInt(Tas(1)) = 1 Then
-                            Natorig2.V = TNatPceOrigV.Item01
+                            NatPceOrig.V = TNatPceOrigV.Item01
                         End If
                         If CInt(Tas(1)) = 2 Then
-                            Natorig2.V = TNatPceOrigV.Item02
+                            NatPceOrig.V = TNatPceOrigV.Item02
                         End If
                         If CInt(Tas(1)) = 3 Then
-                            Natorig2.V = TNatPceOrigV.Item03
+                            NatPceOrig.V = TNatPceOrigV.Item03
                         End If
                         Recette.PES_RecetteAller.Bordereau(Bordereau).Piece(Piece).LigneDePiece(PjAnnexe).BlocLignePiece.RattachPiece =
-                            ToRattachPiece(Natorig2.V,
+                            ToRattachPiece(NatPceOrig.V,
                             Tas(2), Tas(3), Tas(4))
                     End If
                     Titre = LectRecette("0012", Nofic)
@@ -353,121 +353,121 @@ Public Class PesRecettes
                         GoTo SuiteRecette
                     End If
                     Tas = Split(Titre, "|")
-                    Dim TypNatIdTiers2 As New TNatIdTiers
+                    Dim NatIdTiers As New TNatIdTiers
                     ' The identifier nature is set only when the category in field 4 is not 1.
                     ' Codes 2 to 5 map one step lower, to Item01 to Item04.
                     If Not Trim(Tas(2)) = "" Then
                         If CInt(Tas(4)) <> 1 Then
                             If CInt(Tas(2)) = 2 Then
-                                TypNatIdTiers2.V = TNatIdTiersV.Item01
+                                NatIdTiers.V = TNatIdTiersV.Item01
                             End If
                             If CInt(Tas(2)) = 3 Then
-                                TypNatIdTiers2.V = TNatIdTiersV.Item02
+                                NatIdTiers.V = TNatIdTiersV.Item02
                             End If
 
                             If CInt(Tas(2)) = 4 Then
-                                TypNatIdTiers2.V = TNatIdTiersV.Item03
+                                NatIdTiers.V = TNatIdTiersV.Item03
                             End If
 
                             If CInt(Tas(2)) = 5 Then
-                                TypNatIdTiers2.V = TNatIdTiersV.Item04
+                                NatIdTiers.V = TNatIdTiersV.Item04
                             End If
 
                         End If
                     End If
                     ' Category codes map to the member with the same number, so 20 gives Item20.
-                    ' Codes outside the list leave TypCatTiers2 at its default, and that default
+                    ' Codes outside the list leave CatTiers at its default, and that default
                     ' is written. Field 4 must be numeric, since CInt throws on blank or text.
-                    Dim TypCatTiers2 As New TCatTiers
+                    Dim CatTiers As New TCatTiers
                     If CInt(Tas(4)) = 1 Then
-                        TypCatTiers2.V = TCatTiersV.Item01
+                        CatTiers.V = TCatTiersV.Item01
                     End If
 
                     If CInt(Tas(4)) = 20 Then
-                        TypCatTiers2.V = TCatTiersV.Item20
+                        CatTiers.V = TCatTiersV.Item20
                     End If
 
                     If CInt(Tas(4)) = 21 Then
-                        TypCatTiers2.V = TCatTiersV.Item21
+                        CatTiers.V = TCatTiersV.Item21
                     End If
 
                     If CInt(Tas(4)) = 22 Then
-                        TypCatTiers2.V = TCatTiersV.Item22
+                        CatTiers.V = TCatTiersV.Item22
                     End If
 
                     If CInt(Tas(4)) = 23 Then
-                        TypCatTiers2.V = TCatTiersV.Item23
+                        CatTiers.V = TCatTiersV.Item23
                     End If
 
                     If CInt(Tas(4)) = 24 Then
-                        TypCatTiers2.V = TCatTiersV.Item24
+                        CatTiers.V = TCatTiersV.Item24
                     End If
 
                     If CInt(Tas(4)) = 25 Then
-                        TypCatTiers2.V = TCatTiersV.Item25
+                        CatTiers.V = TCatTiersV.Item25
                     End If
 
                     If CInt(Tas(4)) = 26 Then
-                        TypCatTiers2.V = TCatTiersV.Item26
+                        CatTiers.V = TCatTiersV.Item26
                     End If
 
                     If CInt(Tas(4)) = 27 Then
-                        TypCatTiers2.V = TCatTiersV.Item27
+                        CatTiers.V = TCatTiersV.Item27
                     End If
 
                     If CInt(Tas(4)) = 28 Then
-                        TypCatTiers2.V = TCatTiersV.Item28
+                        CatTiers.V = TCatTiersV.Item28
                     End If
                     If CInt(Tas(4)) = 29 Then
-                        TypCatTiers2.V = TCatTiersV.Item29
+                        CatTiers.V = TCatTiersV.Item29
                     End If
                     If CInt(Tas(4)) = 50 Then
-                        TypCatTiers2.V = TCatTiersV.Item50
+                        CatTiers.V = TCatTiersV.Item50
                     End If
 
                     If CInt(Tas(4)) = 60 Then
-                        TypCatTiers2.V = TCatTiersV.Item60
+                        CatTiers.V = TCatTiersV.Item60
                     End If
 
                     If CInt(Tas(4)) = 61 Then
-                        TypCatTiers2.V = TCatTiersV.Item61
+                        CatTiers.V = TCatTiersV.Item61
                     End If
 
                     If CInt(Tas(4)) = 62 Then
-                        TypCatTiers2.V = TCatTiersV.Item62
+                        CatTiers.V = TCatTiersV.Item62
                     End If
                     If CInt(Tas(4)) = 63 Then
-                        TypCatTiers2.V = TCatTiersV.Item63
+                        CatTiers.V = TCatTiersV.Item63
                     End If
                     If CInt(Tas(4)) = 64 Then
-                        TypCatTiers2.V = TCatTiersV.Item64
+                        CatTiers.V = TCatTiersV.Item64
                     End If
                     If CInt(Tas(4)) = 65 Then
-                        TypCatTiers2.V = TCatTiersV.Item65
+                        CatTiers.V = TCatTiersV.Item65
                     End If
                     If CInt(Tas(4)) = 70 Then
-                        TypCatTiers2.V = TCatTiersV.Item70
+                        CatTiers.V = TCatTiersV.Item70
                     End If
                     If CInt(Tas(4)) = 71 Then
-                        TypCatTiers2.V = TCatTiersV.Item71
+                        CatTiers.V = TCatTiersV.Item71
                     End If
                     If CInt(Tas(4)) = 72 Then
-                        TypCatTiers2.V = TCatTiersV.Item72
+                        CatTiers.V = TCatTiersV.Item72
                     End If
                     If CInt(Tas(4)) = 73 Then
-                        TypCatTiers2.V = TCatTiersV.Item73
+                        CatTiers.V = TCatTiersV.Item73
                     End If
                     If CInt(Tas(4)) = 74 Then
-                        TypCatTiers2.V = TCatTiersV.Item74
+                        CatTiers.V = TCatTiersV.Item74
                     End If
 
                     ' Legal nature in field 5 follows the code-minus-one rule. ToInfoTiers writes
                     ' the identifier nature only when field 1, the identifier, is non-blank.
                     Recette.PES_RecetteAller.Bordereau(Bordereau).Piece(Piece).LigneDePiece(PjAnnexe).Tiers(0).InfoTiers =
                         ToInfoTiers(Tas(1),
-                                    TypNatIdTiers2.V,
+                                    NatIdTiers.V,
                                     Tas(3),
-                                    TypCatTiers2.V,
+                                    CatTiers.V,
                                     CType([Enum].Parse(GetType(TNatJurV), Str(CInt(Tas(5)) - 1)), TNatJurV),
                                     Tas(6),
                                     Tas(7),
@@ -566,8 +566,8 @@ SuiteRecette:
 
         ' The unsigned XML is always written to C:\Helios first. When signing is enabled, this
         ' file is the input of the signature step.
-        ModUtile.SerializeObjectUtf8AndReplace("C:\Helios\" & NomFichier102 & ".xml", Recette)
-        Construc = "C:\Helios\" & NomFichier102 & ".xml"
+        ModUtile.SerializeObjectUtf8AndReplace("C:\Helios\" & NomFichier & ".xml", Recette)
+        Construc = "C:\Helios\" & NomFichier & ".xml"
         ' Without signing, the unsigned file stays in C:\Helios as the final output.
         If RestAvecTVA = "VRAI" And Not Trim(TexteAHacher) = "" Then
             Try
@@ -576,7 +576,7 @@ SuiteRecette:
                 Application.DoEvents()
                 ' The signed copy is written beside the unsigned one, with a "Signe" prefix. It is
                 ' moved to the accounting post folder only after its signature verifies.
-                SigneXML = Signature.SignXmlFile(Construc, "C:\Helios\Signe" & NomFichier102 & ".xml", TexteAHacher)
+                SigneXML = Signature.SignXmlFile(Construc, "C:\Helios\Signe" & NomFichier & ".xml", TexteAHacher)
 
                 If SigneXML = True Then
                     Contenu.Text = "VERIFICATION DE LA SIGNATURE"
@@ -586,7 +586,7 @@ SuiteRecette:
                     System.Threading.Thread.Sleep(1000)
                     Application.DoEvents()
 
-                    SigneXML = Signature.VerifyXmlFile("C:\Helios\Signe" & NomFichier102 & ".xml", TexteAHacher)
+                    SigneXML = Signature.VerifyXmlFile("C:\Helios\Signe" & NomFichier & ".xml", TexteAHacher)
                     If SigneXML = True Then
                         Contenu.Text = "DOCUMENT SIGNE VALIDE"
                         Me.Show()
@@ -597,18 +597,18 @@ SuiteRecette:
                         ' RestPosteComptable is used as a plain prefix, so it must end with a path
                         ' separator. File.Move throws if the target already exists, and only
                         ' CryptographicException is caught around this block.
-                        System.IO.File.Move("C:\Helios\Signe" & NomFichier102 & ".xml", RestPosteComptable & NomFichier102 & ".xml")
+                        System.IO.File.Move("C:\Helios\Signe" & NomFichier & ".xml", RestPosteComptable & NomFichier & ".xml")
                         Me.Refresh()
                         System.Threading.Thread.Sleep(1000)
                         Application.DoEvents()
-                        MessageBox.Show("Le fichier est mémorisé sur :" & vbCrLf & RestPosteComptable & NomFichier102, _
+                        MessageBox.Show("Le fichier est mémorisé sur :" & vbCrLf & RestPosteComptable & NomFichier, _
                         "Hélios", MessageBoxButtons.OK, _
                         MessageBoxIcon.Information)
                     Else
                         MessageBox.Show("Erreur lors de la verification de la signature du document XML ", _
                         "Erreur signature", MessageBoxButtons.OK, _
                         MessageBoxIcon.Error)
-                        System.IO.File.Delete("C:\Helios\Signe" & NomFichier102 & ".xml")
+                        System.IO.File.Delete("C:\Helios\Signe" & NomFichier & ".xml")
                     End If
                 Else
                     MessageBox.Show("Erreur lors de la signature du document XML ou la clé n'est pas connectée", _
@@ -623,11 +623,11 @@ SuiteRecette:
             ' This delete is reached after success, failed signing, failed verification or a
             ' caught CryptographicException. In each of those cases the unsigned copy is removed.
             Try
-                System.IO.File.Delete("C:\Helios\" & NomFichier102 & ".xml")
+                System.IO.File.Delete("C:\Helios\" & NomFichier & ".xml")
             Catch
             End Try
         Else
-            MessageBox.Show("Le fichier est mémorisé sur :" & vbCrLf & "c:\helios\" & NomFichier102, "Hélios", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Le fichier est mémorisé sur :" & vbCrLf & "c:\helios\" & NomFichier, "Hélios", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
 
