@@ -44,23 +44,23 @@ Public Class PesRecettes
         Dim Tas() As String
         Dim Recette As PES_Aller = New PES_Aller()
         Dim Nofic As Integer
-        Dim TexteAHacher As String
-        Dim RestAvecTVA As String
-        Dim RestPosteComptable As String
-        Dim NoFichCTX As String
+        Dim SujetCertificat As String
+        Dim Dematerialisee As String
+        Dim DossierPosteComptable As String
+        Dim DossierExport As String
         Dim SigneXML As Boolean
 
         Dim NomFichier As String
-        Dim Construc As String
+        Dim FichierNonSigne As String
 
         ' M14EXP is used as a plain prefix, so it must end with a path separator. When it is
         ' unset, the file names resolve against the current directory.
-        NoFichCTX = Environment.GetEnvironmentVariable("M14EXP")
+        DossierExport = Environment.GetEnvironmentVariable("M14EXP")
 
         Nofic = FreeFile()
         Try
             ' If the export cannot be opened, a message is shown and no XML is written.
-            FileOpen(Nofic, NoFichCTX + "RecetteAl", OpenMode.Input)
+            FileOpen(Nofic, DossierExport + "RecetteAl", OpenMode.Input)
         Catch
             MessageBox.Show("Erreur ouverture Fichier RECETTEAL")
             Exit Sub
@@ -75,15 +75,15 @@ Public Class PesRecettes
         ' Field 0 holds the record code, and fields 1 to 12 are read. A header with fewer than 13
         ' fields throws IndexOutOfRangeException.
         Tas = Split(Titre, "|")
-        RestAvecTVA = Trim(Tas(5))
-        RestPosteComptable = Trim(Tas(6))
+        Dematerialisee = Trim(Tas(5))
+        DossierPosteComptable = Trim(Tas(6))
         startRct.Role = Trim(Tas(7))
         startRct.CodPost = Trim(Tas(8))
         startRct.Ville = Trim(Tas(9))
         startRct.IdSignature = "ID" & Trim(Tas(10))
         ' Field 11 is passed to the signing and verification calls. A blank value disables signing
-        ' even when RestAvecTVA is "VRAI".
-        TexteAHacher = Trim(Tas(11))
+        ' even when Dematerialisee is "VRAI".
+        SujetCertificat = Trim(Tas(11))
         Dim datjourems As Date = Date.Now
         ' Builds a "-yyyyMMdd-HHmmss" suffix by slicing the date's string form. This assumes the
         ' current culture renders the date as dd/MM/yyyy HH:mm:ss. Characters 7 to 10 give the
@@ -147,7 +147,7 @@ Public Class PesRecettes
         Recette.PES_RecetteAller.EnTeteRecette.IdVer.V = Tas(1)
         ' The test is exact and case-sensitive on the trimmed field. Only "VRAI" sets the
         ' dematerialised flag, and the same test gates signing at the end.
-        If RestAvecTVA = "VRAI" Then
+        If Dematerialisee = "VRAI" Then
             Recette.PES_RecetteAller.EnTeteRecette.InfoDematerialisee = New Base_Booleen()
             Recette.PES_RecetteAller.EnTeteRecette.InfoDematerialisee.V = 1
         End If
@@ -514,7 +514,7 @@ SuiteRecette:
         ' document is saved with the attachments built so far. An attachment that cannot be read
         ' is reported and left out, and the next lines are still read.
         Try
-            FileOpen(Nofic, NoFichCTX + "RECETTEPJ", OpenMode.Input)
+            FileOpen(Nofic, DossierExport + "RECETTEPJ", OpenMode.Input)
             Try
                 Titre = LineInput(Nofic)
             Catch
@@ -567,16 +567,16 @@ SuiteRecette:
         ' The unsigned XML is always written to C:\Helios first. When signing is enabled, this
         ' file is the input of the signature step.
         ModUtile.SerializeObjectUtf8AndReplace("C:\Helios\" & NomFichier & ".xml", Recette)
-        Construc = "C:\Helios\" & NomFichier & ".xml"
+        FichierNonSigne = "C:\Helios\" & NomFichier & ".xml"
         ' Without signing, the unsigned file stays in C:\Helios as the final output.
-        If RestAvecTVA = "VRAI" And Not Trim(TexteAHacher) = "" Then
+        If Dematerialisee = "VRAI" And Not Trim(SujetCertificat) = "" Then
             Try
                 Contenu.Text = "SIGNATURE DU DOCUMENT"
                 Me.Refresh()
                 Application.DoEvents()
                 ' The signed copy is written beside the unsigned one, with a "Signe" prefix. It is
                 ' moved to the accounting post folder only after its signature verifies.
-                SigneXML = Signature.SignXmlFile(Construc, "C:\Helios\Signe" & NomFichier & ".xml", TexteAHacher)
+                SigneXML = Signature.SignXmlFile(FichierNonSigne, "C:\Helios\Signe" & NomFichier & ".xml", SujetCertificat)
 
                 If SigneXML = True Then
                     Contenu.Text = "VERIFICATION DE LA SIGNATURE"
@@ -586,7 +586,7 @@ SuiteRecette:
                     System.Threading.Thread.Sleep(1000)
                     Application.DoEvents()
 
-                    SigneXML = Signature.VerifyXmlFile("C:\Helios\Signe" & NomFichier & ".xml", TexteAHacher)
+                    SigneXML = Signature.VerifyXmlFile("C:\Helios\Signe" & NomFichier & ".xml", SujetCertificat)
                     If SigneXML = True Then
                         Contenu.Text = "DOCUMENT SIGNE VALIDE"
                         Me.Show()
@@ -594,14 +594,14 @@ SuiteRecette:
                         Me.Refresh()
                         System.Threading.Thread.Sleep(1000)
                         Application.DoEvents()
-                        ' RestPosteComptable is used as a plain prefix, so it must end with a path
+                        ' DossierPosteComptable is used as a plain prefix, so it must end with a path
                         ' separator. File.Move throws if the target already exists, and only
                         ' CryptographicException is caught around this block.
-                        System.IO.File.Move("C:\Helios\Signe" & NomFichier & ".xml", RestPosteComptable & NomFichier & ".xml")
+                        System.IO.File.Move("C:\Helios\Signe" & NomFichier & ".xml", DossierPosteComptable & NomFichier & ".xml")
                         Me.Refresh()
                         System.Threading.Thread.Sleep(1000)
                         Application.DoEvents()
-                        MessageBox.Show("Le fichier est mémorisé sur :" & vbCrLf & RestPosteComptable & NomFichier, _
+                        MessageBox.Show("Le fichier est mémorisé sur :" & vbCrLf & DossierPosteComptable & NomFichier, _
                         "Hélios", MessageBoxButtons.OK, _
                         MessageBoxIcon.Information)
                     Else
@@ -982,69 +982,69 @@ SuiteRecette:
                                     ByVal TypePJ As String) As TPES_PJsPJ
         Dim reader As BinaryReader
         Dim ts As FileStream
-        Dim j As TPES_PJContenuFichier
+        Dim Fichier As TPES_PJContenuFichier
 
         ToPJ = New TPES_PJsPJ()
         ToPJ.Contenu = New TPES_PJContenu()
-        j = New TPES_PJContenuFichier()
-        j.MIMEType = "application/typ"
+        Fichier = New TPES_PJContenuFichier()
+        Fichier.MIMEType = "application/typ"
         Dim buff() As String
-        Dim DropChemin As String
+        Dim CheminArchive As String
         ' The extension is the text after the first dot. "report.pdf" gives "pdf", while "a.b.pdf"
         ' gives "b" and keeps the default type. A name without a dot has no element 1 and throws,
         ' and the caller reports that attachment.
         buff = Split(TNomPJGz, ".")
         If buff(1) = "pdf" Or buff(1) = "PDF" Then
-            j.MIMEType = "application/pdf"
+            Fichier.MIMEType = "application/pdf"
         End If
         If buff(1) = "xls" Or buff(1) = "XLS" Then
-            j.MIMEType = "application/excel"
+            Fichier.MIMEType = "application/excel"
         End If
         If buff(1) = "doc" Or buff(1) = "docx" Then
-            j.MIMEType = "application/msword"
+            Fichier.MIMEType = "application/msword"
         End If
         If buff(1) = "DOC" Or buff(1) = "DOCX" Then
-            j.MIMEType = "application/msword"
+            Fichier.MIMEType = "application/msword"
         End If
         If buff(1) = "rtf" Or buff(1) = "RTF" Then
-            j.MIMEType = "application/rtf"
+            Fichier.MIMEType = "application/rtf"
         End If
         If buff(1) = "xhl" Or buff(1) = "XHL" Then
-            j.MIMEType = "application/xhl"
+            Fichier.MIMEType = "application/xhl"
         End If
         If buff(1) = "jpe" Or buff(1) = "jpeg" Or buff(1) = "jpg" Then
-            j.MIMEType = "application/jpeg"
+            Fichier.MIMEType = "application/jpeg"
         End If
         If buff(1) = "JPE" Or buff(1) = "JPEG" Or buff(1) = "JPG" Then
-            j.MIMEType = "application/jpeg"
+            Fichier.MIMEType = "application/jpeg"
         End If
         If buff(1) = "html" Or buff(1) = "HTML" Then
-            j.MIMEType = "text/html"
+            Fichier.MIMEType = "text/html"
         End If
         If buff(1) = "txt" Or buff(1) = "TXT" Then
-            j.MIMEType = "text/plain"
+            Fichier.MIMEType = "text/plain"
         End If
         If buff(1) = "xml" Or buff(1) = "XML" Then
-            j.MIMEType = "text/xml"
+            Fichier.MIMEType = "text/xml"
         End If
         ' The archive path is ChemDoc + "titre\archives" + exercise + "\gz\" + id + name + ".gz",
         ' so ChemDoc must end with a separator. For id "X1" and name "f.pdf" the file is
         ' ...\archivesE\gz\X1f.pdf.gz.
-        DropChemin = startRct.ChemDoc + "titre\archives" + startRct.Exer + "\gz\" + TIdUnique + TNomPJGz + ".gz"
+        CheminArchive = startRct.ChemDoc + "titre\archives" + startRct.Exer + "\gz\" + TIdUnique + TNomPJGz + ".gz"
         ' FileShare.ReadWrite allows reading while another process still has the file open for
         ' writing.
-        ts = New FileStream(DropChemin, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+        ts = New FileStream(CheminArchive, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
         reader = New BinaryReader(ts)
-        j.Value = reader.ReadBytes(ts.Length)
-        Do While Not (ts.Length = j.Value.Length)
+        Fichier.Value = reader.ReadBytes(ts.Length)
+        Do While Not (ts.Length = Fichier.Value.Length)
             System.Threading.Thread.Sleep(10)
             ts.Position = 0
-            j.Value = reader.ReadBytes(ts.Length)
+            Fichier.Value = reader.ReadBytes(ts.Length)
         Loop
 
-        If TTransfert = "O" Then j.Value = reader.ReadBytes(0)
+        If TTransfert = "O" Then Fichier.Value = reader.ReadBytes(0)
         reader.Close()
-        ToPJ.Contenu.Fichier = j
+        ToPJ.Contenu.Fichier = Fichier
         ToPJ.IdUnique = New Base_Alphanum50()
         ToPJ.NomPJ = New Base_Texte100()
         ToPJ.TypePJ = New Base_Alphanum3()
@@ -1171,13 +1171,13 @@ SuiteRecette:
                                        ByVal TRepMt As String) As TFacturePESIndiv
         Dim Nofich As Integer
         Dim ligneFacture As String
-        Dim fichDeb As String
+        Dim DossierExport As String
         Dim CatTiers As TCatTiers
         Dim tas() As String
         Dim BCL As Integer
 
         ToFactureIndiv = New TFacturePESIndiv()
-        fichDeb = Environment.GetEnvironmentVariable("M14EXP")
+        DossierExport = Environment.GetEnvironmentVariable("M14EXP")
         ToFactureIndiv.NumeroFacture = New Base_Texte50()
         ToFactureIndiv.Debiteur = New TTiersFacture()
         ToFactureIndiv.TotalAPayer = New TTotalAPayer()
@@ -1405,7 +1405,7 @@ SuiteRecette:
         BCL = 0
         Nofich = FreeFile()
         ' The file is opened outside any Try, so a missing file throws to the caller.
-        FileOpen(Nofich, fichDeb & "RECETTEFCINDLG", OpenMode.Input)
+        FileOpen(Nofich, DossierExport & "RECETTEFCINDLG", OpenMode.Input)
         Try
             ligneFacture = LineInput(Nofich)
         Catch
