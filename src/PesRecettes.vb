@@ -10,7 +10,7 @@ Public Class PesRecettes
     Public Sub New()
         MyBase.New()
 
-        'REMARQUE : The Code généré est requis par le Concepteur Windows Form
+        'Cet appel est requis par le Concepteur Windows Form
         InitializeComponent()
 
     End Sub
@@ -1439,8 +1439,8 @@ SuiteRecette:
         ToFactureIndiv.TotalAPayer.MtTotalHT.V = TTOMtTotalHT
         ToFactureIndiv.TotalAPayer.MtTotalTVA.V = TTOMtTotalTVA
         ToFactureIndiv.TotalAPayer.MtTotalTTC.V = TTOMtTotalTTC
-        ' The title reference needs both exercise and batch number, and the optical talon at 1426
-        ' needs both of its lines.
+        ' The title reference needs both exercise and batch number, and the optical talon needs
+        ' both of its lines.
         If Not TExercice = "" And Not TNumBordereau = "" Then
             ToFactureIndiv.RefTitre = New TRefTitre()
             ToFactureIndiv.RefTitre.Exercice = New Base_Annee()

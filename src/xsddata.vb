@@ -578,7 +578,6 @@ End Class
 '*** Objets de Base Comptabilité publique *** '
 
 Public Class TPES_RefCompta
-    Inherits Object
     '---------------------------------------------------------------------
     ' Définit l'objet spécifié par un domaine, un exercice, un
     ' type d'objet, un identifiant et éventuellement un complément
@@ -647,7 +646,6 @@ Public Class TPES_PJsPJ
 End Class
 
 Public Class TPES_PJsEnTetePES_PJ
-    Inherits Object
     <XmlElement(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> Public IdVer As Base_Num2
 End Class
 
